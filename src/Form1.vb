@@ -14,7 +14,7 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 #Region "Form_Load"
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Ver_No
         Dim sFile As String
         Dim sr As StreamReader
@@ -232,7 +232,7 @@ Partial Public Class Form1
     End Sub
 #End Region
 #Region "Form_Close"
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim MyStreamWriter As StreamWriter
         ' Settings are written first, before any network call below runs.
         MyStreamWriter = New StreamWriter(my_Path + "\EasyPal_Front\Init.cfg", False, System.Text.Encoding.Default)
