@@ -89,7 +89,9 @@ Partial Public Class Form1
 
         Me.PictureBox1.Refresh()
 
-        PictureBox1.Image.Save(myfolder & "\image10", System.Drawing.Imaging.ImageFormat.Jpeg)
+        Using fs As New FileStream(myfolder & "\image10", FileMode.Create)
+            PictureBox1.Image.Save(fs, System.Drawing.Imaging.ImageFormat.Jpeg)
+        End Using
 
     End Sub
 
@@ -453,7 +455,7 @@ l0:
                     TextBox10.Text = "New Picture Received"
                 End If
 
-                Normal_CMD = e.FullPath
+                Normal_CMD = myfolder2 & "\" & Path.GetFileName(e.FullPath)
                 If Normal_CMD.Contains(".CMD") = True Or Normal_CMD.Contains(".cmd") Then
                     If Form6.Visible = True Then
                         Form6.Visible = False
@@ -476,8 +478,8 @@ l0:
                         TextBox9.Text = HisCallc
                         TextBox7.Text = HisSNRc
                         TextBox8.Text = "Normal"
-                        If File.Exists(e.FullPath) Then
-                            FileCopy(e.FullPath, EasyFile3 & "\20" & HisPicture)
+                        If File.Exists(Normal_CMD) Then
+                            FileCopy(Normal_CMD, EasyFile3 & "\20" & HisPicture)
                         End If
 
                         TabControl1.SelectedIndex = 1
@@ -749,7 +751,9 @@ l0:
             If System.Windows.Forms.Clipboard.ContainsImage = True Then
                 Dim clpImage As Image = System.Windows.Forms.Clipboard.GetImage()
                 PictureBox10.Image = clpImage
-                PictureBox10.Image.Save(my_Path & "\tempW\" & TextBox1.Text & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                Using fs As New FileStream(my_Path & "\tempW\" & TextBox1.Text & ".jpg", FileMode.Create)
+                    PictureBox10.Image.Save(fs, System.Drawing.Imaging.ImageFormat.Jpeg)
+                End Using
             End If
 
         End If

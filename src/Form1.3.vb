@@ -58,27 +58,27 @@ Partial Public Class Form1
         ' position after its "=" padding. rnd.Next(10) returns 0 to 9.
         Select Case sample_int
             Case 0
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_A") & "A"
+                msg51 = EncryptString(aaa, "kitasouma") & "A"
             Case 1
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_B") & "B"
+                msg51 = EncryptString(aaa, "tonemachi") & "B"
             Case 2
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_C") & "C"
+                msg51 = EncryptString(aaa, "ibarakiken") & "C"
             Case 3
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_D") & "D"
+                msg51 = EncryptString(aaa, "eastjapan") & "D"
             Case 4
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_E") & "E"
+                msg51 = EncryptString(aaa, "fukawa") & "E"
             Case 5
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_F") & "F"
+                msg51 = EncryptString(aaa, "fusaeki") & "F"
             Case 6
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_G") & "G"
+                msg51 = EncryptString(aaa, "inzaisi") & "G"
             Case 7
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_H") & "H"
+                msg51 = EncryptString(aaa, "chibaken") & "H"
             Case 8
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_I") & "I"
+                msg51 = EncryptString(aaa, "koutouku") & "I"
             Case 9
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_J") & "J"
+                msg51 = EncryptString(aaa, "sinonomebasi") & "J"
             Case 10
-                msg51 = EncryptString(aaa, "PLACEHOLDER_KEY_K") & "K"
+                msg51 = EncryptString(aaa, "kachidokibasi") & "K"
         End Select
 
         'ファイル作成
@@ -531,7 +531,9 @@ Partial Public Class Form1
             PictureBox10.Image = picture_B
             ' The picture is saved as "<call>.jpg" in tempW, the same path Button7 checks. An
             ' empty call saves it as ".jpg".
-            PictureBox10.Image.Save(my_Path & "\tempW\" & TextBox1.Text & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            Using fs As New FileStream(my_Path & "\tempW\" & TextBox1.Text & ".jpg", FileMode.Create)
+                PictureBox10.Image.Save(fs, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
         End If
     End Sub
 

@@ -298,7 +298,7 @@ end1:
             Case IO.WatcherChangeTypes.Created
                 ' Only the creation of EasyFile1 is handled; other new files leave the watcher
                 ' running.
-                If EasyFile1 = e.FullPath Then
+                If EasyFile1 = myfolder & "\" & Path.GetFileName(e.FullPath) Then
                     ' Stop watching before copying and reading, so these steps raise no further
                     ' events. Events run on the UI thread, so the two sleeps freeze the form for
                     ' about 4 seconds.

@@ -402,6 +402,7 @@ Partial Public Class Form1
                         If New_Size = Old_Size Then
                             TextBox10.Text = "Same File Error !!!"
                         Else
+                            Old_Size = New_Size
                             TextBox7.Text = HisSNR
                             TextBox9.Text = HisCall
                             TextBox8.Text = Pic_Style

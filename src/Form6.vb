@@ -153,38 +153,38 @@ Public Class Form6
                         Try
                             Select Case Now_No
                                 Case "A"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_A")
+                                    Now_HTML = DecryptString(New_HTML, "kitasouma")
                                     Check_Picture = 1
                                 Case "B"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_B")
+                                    Now_HTML = DecryptString(New_HTML, "tonemachi")
                                     Check_Picture = 1
                                 Case "C"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_C")
+                                    Now_HTML = DecryptString(New_HTML, "ibarakiken")
                                     Check_Picture = 1
                                 Case "D"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_D")
+                                    Now_HTML = DecryptString(New_HTML, "eastjapan")
                                     Check_Picture = 1
                                 Case "E"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_E")
+                                    Now_HTML = DecryptString(New_HTML, "fukawa")
                                     Check_Picture = 1
                                 Case "F"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_F")
+                                    Now_HTML = DecryptString(New_HTML, "fusaeki")
                                     Check_Picture = 1
                                 Case "G"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_G")
+                                    Now_HTML = DecryptString(New_HTML, "inzaisi")
                                     Check_Picture = 1
                                 Case "H"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_H")
+                                    Now_HTML = DecryptString(New_HTML, "chibaken")
                                     Check_Picture = 1
 
                                 Case "I"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_I")
+                                    Now_HTML = DecryptString(New_HTML, "koutouku")
                                     Check_Picture = 1
                                 Case "J"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_J")
+                                    Now_HTML = DecryptString(New_HTML, "sinonomebasi")
                                     Check_Picture = 1
                                 Case "K"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_K")
+                                    Now_HTML = DecryptString(New_HTML, "kachidokibasi")
                                     Check_Picture = 1
                             End Select
                         Catch ex As Exception
@@ -265,38 +265,38 @@ Public Class Form6
                         Try
                             Select Case Now_No
                                 Case "A"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_A")
+                                    Now_HTML = DecryptString(New_HTML, "kitasouma")
                                     Check_Picture = 1
                                 Case "B"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_B")
+                                    Now_HTML = DecryptString(New_HTML, "tonemachi")
                                     Check_Picture = 1
                                 Case "C"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_C")
+                                    Now_HTML = DecryptString(New_HTML, "ibarakiken")
                                     Check_Picture = 1
                                 Case "D"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_D")
+                                    Now_HTML = DecryptString(New_HTML, "eastjapan")
                                     Check_Picture = 1
                                 Case "E"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_E")
+                                    Now_HTML = DecryptString(New_HTML, "fukawa")
                                     Check_Picture = 1
                                 Case "F"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_F")
+                                    Now_HTML = DecryptString(New_HTML, "fusaeki")
                                     Check_Picture = 1
                                 Case "G"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_G")
+                                    Now_HTML = DecryptString(New_HTML, "inzaisi")
                                     Check_Picture = 1
                                 Case "H"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_H")
+                                    Now_HTML = DecryptString(New_HTML, "chibaken")
                                     Check_Picture = 1
 
                                 Case "I"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_I")
+                                    Now_HTML = DecryptString(New_HTML, "koutouku")
                                     Check_Picture = 1
                                 Case "J"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_J")
+                                    Now_HTML = DecryptString(New_HTML, "sinonomebasi")
                                     Check_Picture = 1
                                 Case "K"
-                                    Now_HTML = DecryptString(New_HTML, "PASSWORD_K")
+                                    Now_HTML = DecryptString(New_HTML, "kachidokibasi")
                                     Check_Picture = 1
                             End Select
                         Catch ex As Exception
@@ -584,7 +584,9 @@ WWW:
             End Try
             Dim image_file_name As String = myfolder & "\msgpal.jpg"
             PictureBox1.Image = bit
-            PictureBox1.Image.Save(image_file_name, Imaging.ImageFormat.Jpeg)
+            Using fs As New FileStream(image_file_name, FileMode.Create)
+                PictureBox1.Image.Save(fs, Imaging.ImageFormat.Jpeg)
+            End Using
             Me.FormBorderStyle = FormBorderStyle.Sizable
         End If
 
