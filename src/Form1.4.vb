@@ -456,7 +456,10 @@ end1:
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-
+        ' Timer11 starts this where it leaves both watchers stopped: one tick restarts them.
+        Timer1.Enabled = False
+        Watch_Start3()
+        Watch_Start()
     End Sub
 
 End Class

@@ -50,6 +50,8 @@ def receive(args):
     shutil.copyfile(args.file, os.path.join(transient, saved))
     if name.lower().endswith((".jpg", ".jp2")):
         shutil.copyfile(args.file, os.path.join(transient, "image1"))
+    # The tod line comes last, as from the real program, once the files are settled.
+    time.sleep(2)
     # The SNR is the six characters that stand ten from the line's end.
     write_line(os.path.join(transient, "tod"),
                "PUT Dummy%s+++ %6s ok." % (saved, args.snr + "dB"))
@@ -60,7 +62,7 @@ def normal(args):
     saved = "%s.cmd" % args.call
     # The sender's call stands between the first "-" and ".cmd+", the SNR after " -".
     write_line(os.path.join(transient, "todo"), "PUT Dummy-%s+++ -%sdB  " % (saved, args.snr))
-    time.sleep(0.5)
+    time.sleep(2)
     shutil.copyfile(args.file, os.path.join(autosave, saved))
 
 

@@ -57,7 +57,7 @@ def write(path, data):
 def lay_out():
     for _, _, home in ACCOUNTS:
         os.makedirs(os.path.join(WWW, home), exist_ok=True)
-    for folder in ("report", "report2"):
+    for folder in ("report", "report2", "user/gallery"):
         os.makedirs(os.path.join(WWW, folder), exist_ok=True)
     pal = "ftp://server.example/\r\neasy\r\neasypass\r\nhttp://server.example/easy/\r\n"
     write(os.path.join(WWW, "checkfile", "pal.txt"), encrypt(pal, PAL_PASSWORD))

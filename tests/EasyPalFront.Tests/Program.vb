@@ -18,8 +18,8 @@ Module Program
     Public ReadOnly Autosave As String = AppData & "Autosave/"
     Public ReadOnly AutosaveTX As String = AppData & "AutosaveTX/"
     Public ReadOnly Archive As String = AppData & "Post/"
-    Public ReadOnly Folder As String = Environment.CurrentDirectory & "/"
-    Public ReadOnly Repo As String = Path.GetFullPath(Folder & "../../../../")
+    Public ReadOnly Repo As String = Path.GetFullPath(Path.GetDirectoryName(GetType(Program).Assembly.Location) & "/../../../../../")
+    Public ReadOnly Folder As String = Repo & "src/bin/Debug/net48/"
     Public ReadOnly Stub As String = If(Environment.GetEnvironmentVariable("EASYPAL_STUB"), "/tmp/easypal-stub") & "/"
     Public ReadOnly Www As String = Stub & "www/"
 
@@ -33,9 +33,16 @@ Module Program
     Public Sub Start(Optional lines As String() = Nothing)
         CloseProgram()
         If lines IsNot Nothing Then
+            For Each place In {Transient, Autosave, AutosaveTX, Archive, Www & "user/gallery/", Www & "report/"}
+                Directory.CreateDirectory(place)
+                For Each name In Directory.GetFiles(place)
+                    File.Delete(name)
+                Next
+            Next
             Directory.CreateDirectory(Folder & "EasyPal_Front")
             File.WriteAllLines(Folder & "EasyPal_Front/Init.cfg", lines)
         End If
+        Directory.SetCurrentDirectory(Folder)
         ui = New Thread(Sub() EasyPalFront.My.MyProject.Application.Run(New String() {}))
         ui.SetApartmentState(ApartmentState.STA)
         ui.IsBackground = True
@@ -98,7 +105,11 @@ Module Program
 
     ''' <summary>Waits until the status line shows the text.</summary>
     Public Sub WaitForStatus(text As String, Optional seconds As Integer = 60)
-        WaitFor(Function() Read(Function() Main.TextBox10.Text) = text, seconds)
+        Try
+            WaitFor(Function() Read(Function() Main.TextBox10.Text) = text, seconds)
+        Catch ex As TimeoutException
+            Throw New TimeoutException("the status line stayed """ & Read(Function() Main.TextBox10.Text) & """")
+        End Try
     End Sub
 
     ''' <summary>Runs the SSTV program's stand-in, stubs/easypal.py, with these arguments.</summary>
