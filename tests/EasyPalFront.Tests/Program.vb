@@ -13,6 +13,8 @@ Module Program
 
     Public Main As Form1
     Private ui As Thread
+    Private ReadOnly starts As New Concurrent.BlockingCollection(Of Boolean)
+    Private ReadOnly ended As New ManualResetEventSlim(False)
     Private ReadOnly AppData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "/EasyPal/"
     Public ReadOnly Transient As String = AppData & "Transient/"
     Public ReadOnly Autosave As String = AppData & "Autosave/"
@@ -25,7 +27,7 @@ Module Program
 
     ''' <summary>The Init.cfg lines the tests start with: the stand-in user's own server.</summary>
     Public Function Settings() As String()
-        Return {"JA1TST", "localhost", "me", "mypass", "gallery", "2", "0", "1", "20", "1", "0", "0", "6",
+        Return {"JA1TST", "localhost", "me", "mypass", "gallery", "2", "0", "1", "20", "1", "0", "0", "20",
                 "localhost/user", "0", "0", "1", "0"}
     End Function
 
@@ -43,18 +45,28 @@ Module Program
             File.WriteAllLines(Folder & "EasyPal_Front/Init.cfg", lines)
         End If
         Directory.SetCurrentDirectory(Folder)
-        ui = New Thread(Sub() EasyPalFront.My.MyProject.Application.Run(New String() {}))
-        ui.SetApartmentState(ApartmentState.STA)
-        ui.IsBackground = True
-        ui.Start()
+        ' One thread runs every start, as Mono's WinForms posts to the first thread that ran it.
+        If ui Is Nothing Then
+            ui = New Thread(Sub()
+                                For Each run In starts.GetConsumingEnumerable()
+                                    EasyPalFront.My.MyProject.Application.Run(New String() {})
+                                    ended.Set()
+                                Next
+                            End Sub)
+            ui.SetApartmentState(ApartmentState.STA)
+            ui.IsBackground = True
+            ui.Start()
+        End If
+        ended.Reset()
+        starts.Add(True)
         Main = WaitFor(Function() Application.OpenForms.OfType(Of Form1)().FirstOrDefault(Function(f) f.IsHandleCreated AndAlso f.Visible))
     End Sub
 
     ''' <summary>Closes the main window as the user does and waits for the program to end.</summary>
     Public Function CloseProgram() As String
-        If ui Is Nothing OrElse Not ui.IsAlive Then Return ""
+        If Main Is Nothing OrElse Main.IsDisposed Then Return ""
         Dim said As String = Act(Sub() Main.Close())
-        ui.Join(60000)
+        ended.Wait(60000)
         Return said
     End Function
 
@@ -85,6 +97,49 @@ Module Program
         Loop
         If failure IsNot Nothing Then Throw New Exception("the program failed", failure)
         Return said
+    End Function
+
+    ''' <summary>Clicks the button on its tab, as the user does; returns what a message box said.</summary>
+    Public Function Press(button As Button, Optional answer As DialogResult = DialogResult.OK) As String
+        Return Act(Sub()
+                       Dim page = button.Parent
+                       While page IsNot Nothing AndAlso Not TypeOf page Is TabPage
+                           page = page.Parent
+                       End While
+                       If page IsNot Nothing Then Main.TabControl1.SelectedTab = CType(page, TabPage)
+                       button.PerformClick()
+                   End Sub, answer)
+    End Function
+
+    ''' <summary>Runs the action, answering the file dialog it opens with the file.</summary>
+    Public Sub Choose(dialog As FileDialog, fileName As String, action As Action)
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim nameBox = CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox)
+        Dim open = CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button)
+        Dim done = Main.BeginInvoke(action)
+        WaitFor(Function() nameBox.IsHandleCreated AndAlso nameBox.Visible)
+        nameBox.Invoke(Sub()
+                           nameBox.Text = fileName
+                           open.PerformClick()
+                       End Sub)
+        WaitFor(Function() done.IsCompleted)
+    End Sub
+
+    ''' <summary>Raises a control's Click (or a link's LinkClicked) as a user's click does.</summary>
+    Public Sub Click(control As Control)
+        Act(Sub()
+                If TypeOf control Is LinkLabel Then
+                    Dim link = CType(control, LinkLabel)
+                    GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+                Else
+                    GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+                End If
+            End Sub)
+    End Sub
+
+    ''' <summary>The open form of that kind, read on the program's thread.</summary>
+    Public Function Shown(Of T As Form)() As T
+        Return Read(Function() Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible))
     End Function
 
     ''' <summary>Reads a value on the program's thread.</summary>
