@@ -36,9 +36,11 @@ def folder(name):
 
 
 def write_line(path, line):
-    # The front end reacts to the file being created, so an old one goes first.
+    # The front end reacts to the file being created, so an old one goes first, long enough
+    # before for a watcher that polls to see it gone.
     if os.path.exists(path):
         os.remove(path)
+        time.sleep(2)
     with open(path, "w", newline="\r\n") as f:
         f.write(line + "\n")
 

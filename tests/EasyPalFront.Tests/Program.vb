@@ -50,6 +50,12 @@ Module Program
             ui = New Thread(Sub()
                                 For Each run In starts.GetConsumingEnumerable()
                                     EasyPalFront.My.MyProject.Application.Run(New String() {})
+                                    ' Forms the program made and never showed would be finalized at exit,
+                                    ' which Mono's WinForms does not survive.
+                                    Dim forms = EasyPalFront.My.MyProject.Forms
+                                    For Each form As Form In {forms.m_Form2, forms.m_Form3, forms.m_Form6}
+                                        If form IsNot Nothing Then form.Dispose()
+                                    Next
                                     ended.Set()
                                 Next
                             End Sub)
