@@ -58,6 +58,7 @@ Public Class JobTests
         Assert.Equal("old first", File.ReadAllText(Www & "user/gallery/image2"))
         Assert.Equal("old second", File.ReadAllText(Www & "user/gallery/image3"))
         Assert.Equal({"JA2ABC", "12"}, File.ReadAllLines(Folder & "EasyPal.dat"))
+        WaitFor(Function() File.Exists(Www & "user/gallery/checknew.jpg"))
     End Sub
 
     <Fact>

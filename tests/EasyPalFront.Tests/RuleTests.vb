@@ -9,15 +9,19 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub SavedPositionComesBackOnlyWhenBothAreAboveZero()
+    Public Sub SavedPositionNeedsBothAboveZeroAndMyUrlFillsTheDefaultUrl()
         Dim lines = Settings()
         lines(10) = "100"
         lines(11) = "200"
         Start(lines)
         Assert.Equal(New Point(200, 100), Read(Function() Main.Location))
         lines(10) = "-8"
+        lines(13) = "xxx.yyy.zzz"
+        File.WriteAllText(Folder & "EasyPal_Front/myurl.txt", "localhost/fromfile")
         Start(lines)
+        File.Delete(Folder & "EasyPal_Front/myurl.txt")
         Assert.NotEqual(200, Read(Function() Main.Left))
+        Assert.Equal("localhost/fromfile", Read(Function() Main.TextBox15.Text))
     End Sub
 
     <Fact>
