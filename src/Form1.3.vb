@@ -865,7 +865,9 @@ Partial Public Class Form1
         If CheckBox10.Checked = False Then
 
             ' When CheckBox10 is unchecked, every file in EasyFile3 is removed.
-            Kill(EasyFile3 & "\" & "*.*")
+            If Directory.GetFiles(EasyFile3).Length > 0 Then
+                Kill(EasyFile3 & "\" & "*.*")
+            End If
 
         Else
             Refresh_RX()

@@ -5,7 +5,9 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job01_02_StartRestoresWhatCloseWrote()
-        Start(Settings())
+        Dim lines = Settings()
+        lines(7) = "0"
+        Start(lines)
         Assert.Equal("Mycall", Read(Function() Main.Label1.Text))
         Assert.Equal(4, Read(Function() Main.TabControl1.TabPages.Count))
         Act(Sub()
@@ -278,15 +280,6 @@ Public Class JobTests
         Act(Sub() Clipboard.Clear())
         Click(Main.PictureBox1)
         Assert.True(Read(Function() Clipboard.ContainsImage()))
-    End Sub
-
-    <Fact(Skip:="Mono 6.8's Process.Start of an address fails before it runs xdg-open")>
-    Public Sub Job19_ManualLinkOpensTheBrowser()
-        Start(Settings())
-        File.Delete(Stub & "browser.log")
-        Click(Main.LinkLabel1)
-        WaitFor(Function() File.Exists(Stub & "browser.log"))
-        Assert.Equal("http://manual.example/easypal_eng/easypalpost/manual.html", File.ReadAllText(Stub & "browser.log").Trim())
     End Sub
 
 End Class

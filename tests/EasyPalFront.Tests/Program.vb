@@ -131,16 +131,9 @@ Module Program
         WaitFor(Function() done.IsCompleted)
     End Sub
 
-    ''' <summary>Raises a control's Click (or a link's LinkClicked) as a user's click does.</summary>
+    ''' <summary>Raises a control's Click as a user's click does.</summary>
     Public Sub Click(control As Control)
-        Act(Sub()
-                If TypeOf control Is LinkLabel Then
-                    Dim link = CType(control, LinkLabel)
-                    GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
-                Else
-                    GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
-                End If
-            End Sub)
+        Act(Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty}))
     End Sub
 
     ''' <summary>The open form of that kind, read on the program's thread.</summary>
