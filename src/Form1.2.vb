@@ -85,6 +85,8 @@ Partial Public Class Form1
             G.FillRectangle(Brushes.Black, 2, 2, 170, 12)
             G.DrawString(TextBox11.Text, F, Brushes.White, pos)
         End If
+        G.Dispose()
+        F.Dispose()
 
 
         Me.PictureBox1.Refresh()
@@ -196,7 +198,7 @@ Partial Public Class Form1
                 If CheckBox7.Checked = True And KindofPicture = 4 Then
                     Me.Timer5.Enabled = True
                 Else
-                    Me.BackgroundWorker1.RunWorkerAsync()
+                    If Not Me.BackgroundWorker1.IsBusy Then Me.BackgroundWorker1.RunWorkerAsync()
                 End If
 
                 Me.TextBox10.Text = "Upload Now Processing"
@@ -222,13 +224,18 @@ Partial Public Class Form1
     Private Sub Picture_Read3()
         Dim fs3 As New IO.FileStream(myfolder & "\msgpal.jpg", FileMode.Open, FileAccess.Read)
         On Error GoTo l0
-        PictureBox1.Image = System.Drawing.Image.FromStream(fs3)
+        Dim loaded As System.Drawing.Image = System.Drawing.Image.FromStream(fs3)
+        ' A copy, as the loaded image needs its stream, which is closed next.
+        PictureBox1.Image = New Bitmap(loaded)
+        loaded.Dispose()
         fs3.Close()
         Exit Sub
 l0:
         fs3.Close()
         Dim fs As New IO.FileStream(my_Path & "\nodata.jpg", FileMode.Open, FileAccess.Read)
-        PictureBox1.Image = System.Drawing.Image.FromStream(fs)
+        loaded = System.Drawing.Image.FromStream(fs)
+        PictureBox1.Image = New Bitmap(loaded)
+        loaded.Dispose()
         fs.Close()
         FileCopy(my_Path & "\nodata.jpg", myfolder & "\msgpal.jpg")
     End Sub
@@ -268,18 +275,18 @@ l0:
             ftpReq.UsePassive = False
         End If
 
-        Dim reqStrm As Stream = ftpReq.GetRequestStream()
-        Dim fs As New FileStream(upFile, FileMode.Open, FileAccess.Read)
-        Dim buffer(1023) As Byte
-        While True
-            Dim readSize As Integer = fs.Read(buffer, 0, buffer.Length)
-            If readSize = 0 Then
-                Exit While
-            End If
-            reqStrm.Write(buffer, 0, readSize)
-        End While
-        fs.Close()
-        reqStrm.Close()
+        Using reqStrm As Stream = ftpReq.GetRequestStream()
+            Using fs As New FileStream(upFile, FileMode.Open, FileAccess.Read)
+                Dim buffer(1023) As Byte
+                While True
+                    Dim readSize As Integer = fs.Read(buffer, 0, buffer.Length)
+                    If readSize = 0 Then
+                        Exit While
+                    End If
+                    reqStrm.Write(buffer, 0, readSize)
+                End While
+            End Using
+        End Using
 
         Dim ftpRes As FtpWebResponse = CType(ftpReq.GetResponse(), FtpWebResponse)
         ftpRes.Close()
@@ -291,7 +298,7 @@ l0:
         Dim enc7 As System.Text.Encoding = System.Text.Encoding.Default
         Dim writer7 As New System.IO.StreamWriter(my_Path & "\EasyPal.dat", False, enc7)
         writer7.WriteLine(Me.TextBox9.Text)
-        writer7.WriteLine(Me.TextBox7.Text.Substring(0, ijk - 2))
+        writer7.WriteLine(Me.TextBox7.Text.Substring(0, Math.Max(ijk - 2, 0)))
         writer7.Close()
     End Sub
 
@@ -424,9 +431,11 @@ l0:
     End Sub
     Private Sub Watch_Stop()
 
-        watcher.EnableRaisingEvents = False
-        watcher.Dispose()
-        watcher = Nothing
+        If watcher IsNot Nothing Then
+            watcher.EnableRaisingEvents = False
+            watcher.Dispose()
+            watcher = Nothing
+        End If
         PictureBox4.Visible = False
         If CheckBox4.Checked = False Then
             TextBox10.Text = "受信を停止します。"
@@ -506,6 +515,8 @@ l0:
                         Me.PictureBox3.Visible = False
                         Timer9.Enabled = True
                     End If
+                Else
+                    Call Watch_Start()
                 End If
 
             Case WatcherChangeTypes.Deleted
@@ -637,7 +648,9 @@ l0:
 
         Dim fs_R3 As New IO.FileStream(EasyFile3 + ComboBox2.Text, FileMode.Open, FileAccess.Read)
         On Error Resume Next
-        PictureBox1.Image = System.Drawing.Image.FromStream(fs_R3)
+        Dim loaded As System.Drawing.Image = System.Drawing.Image.FromStream(fs_R3)
+        PictureBox1.Image = New Bitmap(loaded)
+        loaded.Dispose()
         fs_R3.Close()
     End Sub
 
@@ -705,12 +718,12 @@ l0:
 
         End If
 
-        If File.Exists(my_Path & "\temp.txt") Then
-            Kill(my_Path & "\temp.txt")
+        If File.Exists(my_Path & "\tempW\temp.txt") Then
+            Kill(my_Path & "\tempW\temp.txt")
         End If
 
-        If File.Exists(my_Path & "\now.txt") Then
-            Kill(my_Path & "\now.txt")
+        If File.Exists(my_Path & "\tempW\now.txt") Then
+            Kill(my_Path & "\tempW\now.txt")
         End If
 
 

@@ -174,8 +174,8 @@ Partial Public Class Form1
                     If RadioButton1.Checked = True Then
 
                         ' "xxx.yyy.zzz" is the unchanged default URL, so nothing is sent until it
-                        ' is replaced.
-                        If TextBox15.Text = "xxx.yyy.zzz" Then
+                        ' is replaced, nor while it is empty.
+                        If TextBox15.Text = "xxx.yyy.zzz" Or TextBox15.Text = "" Then
                             If CheckBox4.Checked = True Then
                                 MsgBox("Set your URL !!!", MsgBoxStyle.OkOnly Or MsgBoxStyle.ApplicationModal, "EasyPal Post Processor")
                             Else
@@ -228,8 +228,6 @@ Partial Public Class Form1
         '各種オブジェクトの用意
         'FileStreamオブジェクトを作成する
 
-        Dim fs As System.IO.FileStream
-
         Dim myFile2 = myFile
         Dim uri As New Uri(FTPDIR)
         Dim ftpReq As System.Net.FtpWebRequest = _
@@ -254,32 +252,32 @@ Partial Public Class Form1
         End If
 
         '送信するデータのStreamを取得する
-        Dim reqStrm As System.IO.Stream = ftpReq.GetRequestStream()
-        'アップロードするファイルを開く
-        fs = New System.IO.FileStream(myFile2, System.IO.FileMode.Open, _
-            System.IO.FileAccess.Read)
+        Using reqStrm As System.IO.Stream = ftpReq.GetRequestStream()
+            'アップロードするファイルを開く
+            Using fs As New System.IO.FileStream(myFile2, System.IO.FileMode.Open, _
+                System.IO.FileAccess.Read)
 
-        Dim csize As Integer
-        Dim buffer(1023) As Byte
+                Dim csize As Integer
+                Dim buffer(1023) As Byte
 
-        Do While (True)
-            '読み込み
-            csize = fs.Read(buffer, 0, buffer.Length)
+                Do While (True)
+                    '読み込み
+                    csize = fs.Read(buffer, 0, buffer.Length)
 
-            ' Read returns 0 only at the end of the file.
-            If csize = 0 Then
-                Exit Do
-            End If
+                    ' Read returns 0 only at the end of the file.
+                    If csize = 0 Then
+                        Exit Do
+                    End If
 
-            '転送
-            reqStrm.Write(buffer, 0, csize)
-        Loop
+                    '転送
+                    reqStrm.Write(buffer, 0, csize)
+                Loop
 
-        'Streamを閉じる
-        fs.Close()
-        ' The upload is only complete once the request stream is closed, so this has to come
-        ' before GetResponse.
-        reqStrm.Close()
+                'Streamを閉じる
+            End Using
+            ' The upload is only complete once the request stream is closed, so this has to come
+            ' before GetResponse. Both streams are closed also when the transfer fails.
+        End Using
 
 
         'FtpWebResponseを取得する
@@ -474,46 +472,47 @@ Partial Public Class Form1
         rijndael.IV = iv
 
         'FileStreamオブジェクトを作成する
-        Dim encryptedFileStream As New System.IO.FileStream( _
+        ' Every stream is closed also when a wrong password stops the decryption.
+        Using encryptedFileStream As New System.IO.FileStream( _
         sourceFile, _
         System.IO.FileMode.Open, _
         System.IO.FileAccess.Read)
 
-        '復号化オブジェクトを作成する
-        Dim decryptor As System.Security.Cryptography.ICryptoTransform = _
-            rijndael.CreateDecryptor()
+            '復号化オブジェクトを作成する
+            Dim decryptor As System.Security.Cryptography.ICryptoTransform = _
+                rijndael.CreateDecryptor()
 
-        '暗号化されたファイルを読み込むためのCryptoStream
-        Dim crypStream As New System.Security.Cryptography.CryptoStream( _
-            encryptedFileStream, decryptor, _
-            System.Security.Cryptography.CryptoStreamMode.Read)
+            '暗号化されたファイルを読み込むためのCryptoStream
+            Using crypStream As New System.Security.Cryptography.CryptoStream( _
+                encryptedFileStream, decryptor, _
+                System.Security.Cryptography.CryptoStreamMode.Read)
 
-        '復号化されたデータを書き込むためのFileStream
-        Dim decryptedFileStream As New System.IO.FileStream(destFile, _
-            IO.FileMode.Create, IO.FileAccess.Write)
+                '復号化されたデータを書き込むためのFileStream
+                Using decryptedFileStream As New System.IO.FileStream(destFile, _
+                    IO.FileMode.Create, IO.FileAccess.Write)
 
-        '出力用のバッファ（サイズは任意）
-        Dim buffer(1023) As Byte
-        Dim readSize As Integer
+                    '出力用のバッファ（サイズは任意）
+                    Dim buffer(1023) As Byte
+                    Dim readSize As Integer
 
-        '暗号化されたファイルを読み込み、復号化して書き込む
-        Do While (True)
-            '読み込み
-            readSize = crypStream.Read(buffer, 0, buffer.Length)
+                    '暗号化されたファイルを読み込み、復号化して書き込む
+                    Do While (True)
+                        '読み込み
+                        readSize = crypStream.Read(buffer, 0, buffer.Length)
 
-            If readSize = 0 Then
-                Exit Do
-            End If
+                        If readSize = 0 Then
+                            Exit Do
+                        End If
 
-            '書き込み
-            decryptedFileStream.Write(buffer, 0, readSize)
-        Loop
+                        '書き込み
+                        decryptedFileStream.Write(buffer, 0, readSize)
+                    Loop
 
-        '閉じる
-        decryptedFileStream.Close()
-        crypStream.Close()
-        decryptor.Dispose()
-        encryptedFileStream.Close()
+                    '閉じる
+                End Using
+            End Using
+            decryptor.Dispose()
+        End Using
     End Sub
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)

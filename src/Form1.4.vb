@@ -281,12 +281,14 @@ end1:
 
     End Sub
     ''' <summary>
-    ''' Assumes watcher3 exists; calling this twice in a row throws on Nothing.
+    ''' A watcher that is already stopped is left as it is.
     ''' </summary>
     Private Sub Watch_Stop3()
-        watcher3.EnableRaisingEvents = False
-        watcher3.Dispose()
-        watcher3 = Nothing
+        If watcher3 IsNot Nothing Then
+            watcher3.EnableRaisingEvents = False
+            watcher3.Dispose()
+            watcher3 = Nothing
+        End If
         PictureBox5.Visible = False
     End Sub
 
@@ -347,7 +349,7 @@ end1:
                                 ' "+++". For "PUT Dummyde_AB1-pic.jpg+++", comma = 4, point = 23,
                                 ' so 11 characters give "AB1-pic.jpg" and HisPicture becomes
                                 ' "de_AB1-pic.jpg".
-                                comma = LL.IndexOf("Dummyde_")
+                                comma = UU.IndexOf("DUMMYDE_")
                                 point = LL.IndexOf("+++")
                                 length2 = LL.Length
                                 minus = LL.IndexOf("-")
@@ -367,10 +369,10 @@ end1:
                                 TextBox10.Text = HTTP_File
                                 If HisPicture.Contains(".jp2") Or HisPicture.Contains(".JP2") Then
                                     ' Swap the last 3 characters, so "de_AB1-pic.jp2" becomes
-                                    ' "de_AB1-pic.jpg". HTTP_File moves to the converted picture
-                                    ' only if it already exists.
-                                    HisPicture = HisPicture.Substring(0, HisPicture.Length - 3) & "jpg"
-                                    If File.Exists(myfolder & "\" & HisPicture) Then
+                                    ' "de_AB1-pic.jpg", only if the converted picture already
+                                    ' exists. Otherwise the kind below is JP2.
+                                    If File.Exists(myfolder & "\" & HisPicture.Substring(0, HisPicture.Length - 3) & "jpg") Then
+                                        HisPicture = HisPicture.Substring(0, HisPicture.Length - 3) & "jpg"
                                         HTTP_File = myfolder & "\" & HisPicture
                                         KindofPicture = 1
                                         Pic_Style = "JP2"

@@ -209,7 +209,7 @@ Partial Public Class Form1
                 Case 1
                     FTP_Name = "ftp://" + TextBox2.Text + TextBox13.Text + "/"
                 Case 2
-                    FTP_Name = "ftp://" + TextBox2.Text + TextBox13.Text
+                    FTP_Name = "ftp://" + TextBox2.Text + "/" + TextBox13.Text.TrimStart("/"c)
             End Select
         Else
             FTP_Name = "ftp://" + TextBox2.Text + "/"
@@ -437,9 +437,9 @@ Partial Public Class Form1
                                     If CheckBox7.Checked = True Then
                                         Timer5.Enabled = True
                                     Else
-                                        ' RunWorkerAsync throws if the worker is still busy with
-                                        ' the previous picture.
-                                        BackgroundWorker1.RunWorkerAsync()
+                                        ' A worker still busy with the previous picture uploads
+                                        ' image10, which now holds this one, after its rotation.
+                                        If Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
                                         Call Watch_Start3()
                                         Call Watch_Start()
                                     End If
@@ -511,7 +511,7 @@ Partial Public Class Form1
                     Call Write_Report()
                     Call snr_write()
 
-                    BackgroundWorker1.RunWorkerAsync()
+                    If Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
                     TextBox10.Text = "Upload Now Processing"
                 Else
                     If Form6.Visible = True Then Form6.Close()
@@ -558,17 +558,24 @@ err11:
 #Region "Picture_Info"
     Private Sub Picture_Read1()
         Dim fs1 As New FileStream(my_Path + "\msgpal.jpg", IO.FileMode.Open, IO.FileAccess.Read)
-        PictureBox1.Image = Image.FromStream(fs1)
+        Dim loaded As Image = Image.FromStream(fs1)
+        ' A copy, as the loaded image needs its stream, which is closed next.
+        PictureBox1.Image = New Bitmap(loaded)
+        loaded.Dispose()
         fs1.Close()
     End Sub
     Private Sub Picture_Read2()
         Dim fs1 As New FileStream(my_Path + "\default.jpg", IO.FileMode.Open, IO.FileAccess.Read)
-        PictureBox1.Image = Image.FromStream(fs1)
+        Dim loaded As Image = Image.FromStream(fs1)
+        PictureBox1.Image = New Bitmap(loaded)
+        loaded.Dispose()
         fs1.Close()
     End Sub
     Private Sub Picture_Read4()
         Dim fs1 As New FileStream(myfolder + "\image10", IO.FileMode.Open, IO.FileAccess.Read)
-        PictureBox1.Image = Image.FromStream(fs1)
+        Dim loaded As Image = Image.FromStream(fs1)
+        PictureBox1.Image = New Bitmap(loaded)
+        loaded.Dispose()
         fs1.Close()
     End Sub
 #End Region
@@ -663,7 +670,11 @@ err11:
             Kill(EasyFile2)
         End If
         Call Watch_Start()
-        TextBox10.Text = "Upload Finished"
+        If e.Error Is Nothing Then
+            TextBox10.Text = "Upload Finished"
+        Else
+            TextBox10.Text = "Upload Error !!!"
+        End If
 
     End Sub
 #End Region
@@ -751,20 +762,21 @@ err1:
 
 
         '送信するデータを書き込む
-        Dim reqStream As System.IO.Stream = reqFTP.GetRequestStream()
+        ' Both streams are closed, the file first, also when the transfer fails.
+        Using reqStream As System.IO.Stream = reqFTP.GetRequestStream()
 
-        Dim fs As New System.IO.FileStream(MyFai, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        Dim buffer(1024 - 1) As Byte
-        Dim readSize As Integer
-        Do
-            readSize = fs.Read(buffer, 0, buffer.Length)
-            ' Read returns 0 only at end of file. Each pass sends at most 1024 bytes.
-            If readSize = 0 Then Exit Do
-            reqStream.Write(buffer, 0, readSize)
-        Loop
+            Using fs As New System.IO.FileStream(MyFai, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                Dim buffer(1024 - 1) As Byte
+                Dim readSize As Integer
+                Do
+                    readSize = fs.Read(buffer, 0, buffer.Length)
+                    ' Read returns 0 only at end of file. Each pass sends at most 1024 bytes.
+                    If readSize = 0 Then Exit Do
+                    reqStream.Write(buffer, 0, readSize)
+                Loop
 
-        fs.Close()
-        reqStream.Close()
+            End Using
+        End Using
         'アップロードの実行 
         Dim ftpResponse As FtpWebResponse = _
             CType(reqFTP.GetResponse(), FtpWebResponse)

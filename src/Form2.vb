@@ -320,16 +320,23 @@ NoPicture:
         ' error is ignored and the stream is still closed.
         Dim fs As New FileStream(my_Path & "\tempW\EasyPal.jpg", FileMode.Open, FileAccess.Read)
         On Error Resume Next
-        PictureBox2.Image = Image.FromStream(fs)
+        Dim loaded As Image = Image.FromStream(fs)
+        ' A copy, as the loaded image needs its stream, which is closed next.
+        PictureBox2.Image = New Bitmap(loaded)
+        loaded.Dispose()
         fs.Close()
 
     End Sub
 
     Private Sub Picture_Read(ByVal aa As String)
 
-        ' Nothing here catches errors, so callers check File.Exists first.
+        ' A missing file still throws, so callers check File.Exists first. A decode error is
+        ' ignored and the stream is still closed.
         Dim fs As New FileStream(aa, FileMode.Open, FileAccess.Read)
-        PictureBox2.Image = Image.FromStream(fs)
+        On Error Resume Next
+        Dim loaded As Image = Image.FromStream(fs)
+        PictureBox2.Image = New Bitmap(loaded)
+        loaded.Dispose()
         fs.Close()
         Dim k As Single
     End Sub

@@ -216,6 +216,7 @@ Public Class Form6
                                 Err.Clear()
                                 Form1.TextBox10.Text = "No Picture in your server"
                             End Try
+                            If dx1 <> "" Then GoTo WWW
 
                             Load_Pic()
 
@@ -406,7 +407,10 @@ WWW:
         Dim Fs As System.IO.FileStream
         Fs = New System.IO.FileStream(my_Path & "\tempW\EasyPal.jpg", System.IO.FileMode.Open, System.IO.FileAccess.Read)
         On Error Resume Next
-        PictureBox2.Image = Image.FromStream(Fs)
+        Dim loaded As Image = Image.FromStream(Fs)
+        ' A copy, as the loaded image needs its stream, which is closed next.
+        PictureBox2.Image = New Bitmap(loaded)
+        loaded.Dispose()
         Fs.Close()
 
     End Sub
@@ -538,7 +542,9 @@ WWW:
     Private Sub Picture_Read(aa As String)
         Dim Fs As System.IO.FileStream
         Fs = New System.IO.FileStream(aa, System.IO.FileMode.Open, System.IO.FileAccess.Read)
-        PictureBox1.Image = Image.FromStream(Fs)
+        Dim loaded As Image = Image.FromStream(Fs)
+        PictureBox1.Image = New Bitmap(loaded)
+        loaded.Dispose()
         Fs.Close()
     End Sub
 
@@ -555,18 +561,18 @@ WWW:
         Else
             req.UsePassive = False
         End If
-        Dim reqStream As Stream = req.GetRequestStream()
-        Dim fs As FileStream = _
-          New FileStream(sch, FileMode.Open, FileAccess.Read)
-        Dim buffer As Byte() = New Byte(1023) {}
-        Dim readSize As Integer
-        Do While True
-            readSize = fs.Read(buffer, 0, buffer.Length)
-            If readSize = 0 Then Exit Do
-            reqStream.Write(buffer, 0, readSize)
-        Loop
-        fs.Close()
-        reqStream.Close()
+        Using reqStream As Stream = req.GetRequestStream()
+            Using fs As FileStream = _
+              New FileStream(sch, FileMode.Open, FileAccess.Read)
+                Dim buffer As Byte() = New Byte(1023) {}
+                Dim readSize As Integer
+                Do While True
+                    readSize = fs.Read(buffer, 0, buffer.Length)
+                    If readSize = 0 Then Exit Do
+                    reqStream.Write(buffer, 0, readSize)
+                Loop
+            End Using
+        End Using
     End Sub
 
     Sub Copy_Myself()
@@ -655,7 +661,7 @@ WWW:
         Writer.WriteLine("</META>")
         Writer.WriteLine("<BODY bgcolor=""#00006a"" text=""#ffffff"">")
         Writer.WriteLine("<Div align=""center"">")
-        Writer.WriteLine("<FONT SIZE=""+3""<B>GIF PLAYER </B></FONT><BR>")
+        Writer.WriteLine("<FONT SIZE=""+3""><B>GIF PLAYER </B></FONT><BR>")
         Writer.WriteLine("<BR>")
 
         Writer.WriteLine("<Table Border=""10"">")

@@ -49,6 +49,8 @@ Public Class JobTests
     <Fact>
     Public Sub Job06_ReceivedPictureIsArchivedCaptionedAndRotated()
         Start(Settings())
+        Act(Sub() Main.TextBox9.Text = "JA9NEW")
+        Assert.Equal({"JA9NEW", ""}, File.ReadAllLines(Folder & "EasyPal.dat"))
         File.WriteAllText(Www & "user/gallery/image1", "old first")
         File.WriteAllText(Www & "user/gallery/image2", "old second")
         Act(Sub() Main.CheckBox1.Checked = True)
@@ -61,6 +63,12 @@ Public Class JobTests
         Assert.Equal("old second", File.ReadAllText(Www & "user/gallery/image3"))
         Assert.Equal({"JA2ABC", "12"}, File.ReadAllLines(Folder & "EasyPal.dat"))
         WaitFor(Function() File.Exists(Www & "user/gallery/checknew.jpg"))
+        Dim lines = Settings()
+        lines(4) = "missing"
+        Start(lines)
+        Act(Sub() Main.CheckBox1.Checked = True)
+        EasyPal("receive", Picture("moon.jpg", 200), "--call", "JA2ABC", "--snr", "12")
+        WaitForStatus("Upload Error !!!")
     End Sub
 
     <Fact>
@@ -70,6 +78,7 @@ Public Class JobTests
         Assert.Equal(Color.Blue, Read(Function() Main.Button6.ForeColor))
         Assert.True(Read(Function() Main.RadioButton2.Enabled))
         Assert.Equal("http://server.example/easy/", Easy_URL)
+        Assert.False(File.Exists(Folder & "tempW/now.txt") OrElse File.Exists(Folder & "tempW/temp.txt"))
         Assert.Equal("Report System Running server No.1", Read(Function() Main.Label15.Text))
     End Sub
 
@@ -163,7 +172,12 @@ Public Class JobTests
         Start(Settings())
         Act(Sub() Main.CheckBox1.Checked = True)
         Dim command = SendCommand()
-        Act(Sub() Main.CheckBox8.Checked = True)
+        Act(Sub()
+                Main.CheckBox8.Checked = True
+                Main.TextBox10.Text = ""
+            End Sub)
+        File.WriteAllText(Autosave & "de_JA2ABC-saved.jpg", "saved by EasyPal")
+        WaitForStatus("Started Receiving")
         EasyPal("normal", command, "--call", "JA2ABC", "--snr", "5")
         WaitFor(Function() Shown(Of Form6)())
         WaitForStatus("Upload Finished")

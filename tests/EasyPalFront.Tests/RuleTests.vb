@@ -27,7 +27,7 @@ Public Class RuleTests
     <Fact>
     Public Sub FtpNameTakesTheFolderInEachForm()
         Dim lines = Settings()
-        For Each form In {"gallery", "/gallery", "/gallery/", ""}
+        For Each form In {"gallery", "/gallery", "/gallery/", "gallery/", ""}
             lines(4) = form
             Start(lines)
             Assert.Equal(If(form = "", "ftp://localhost/", "ftp://localhost/gallery/"), FTP_Name)
@@ -37,7 +37,7 @@ Public Class RuleTests
     <Fact>
     Public Sub TodLineGivesCallSnrAndKindByExtension()
         Start(Settings())
-        For Each test In {({"de_JA2ABC-anim.gif", "4", "GIF"}), ({"de_JA5XYZ-p.jp2", "1", "JPG"}), ({"de_JA2ABC-page.html", "5", "HTML"})}
+        For Each test In {({"de_JA2ABC-anim.gif", "4", "GIF"}), ({"de_JA5XYZ-p.jp2", "6", "JP2"}), ({"de_JA2ABC-page.html", "5", "HTML"})}
             File.WriteAllText(Autosave & test(0), "saved by EasyPal")
             File.WriteAllText(Transient & "tod", "PUT Dummy" & test(0) & "+++    -3dB ok." & vbCrLf)
             Act(Sub()
@@ -64,6 +64,34 @@ Public Class RuleTests
         Assert.Equal("-12dB", HisSNRc)
         Assert.Equal("-JA6QRS.cmd", HisPicture)
         Assert.Equal(0, Owari_CK)
+    End Sub
+
+    <Fact>
+    Public Sub NormalModeRunsWithTheUploaderOffAndTurnsOffWhileItsWatcherIsStopped()
+        Start(Settings())
+        File.WriteAllText(Transient & "todo", "PUT Dummy-JA6QRS.cmd+++ -12dB  " & vbCrLf)
+        File.WriteAllText(Autosave & "JA6QRS.cmd", "***FMT***=x")
+        Act(Sub()
+                Main.CheckBox8.Checked = True
+                Hidden("watcher_Changed", Nothing, New FileSystemEventArgs(WatcherChangeTypes.Created, Autosave, "JA6QRS.cmd"))
+                Main.CheckBox8.Checked = False
+            End Sub)
+        Assert.Equal("Stopped Receiving", Read(Function() Main.TextBox10.Text))
+    End Sub
+
+    <Fact>
+    Public Sub PictureReceivedWhileTheLastUploadRunsIsTakenByIt()
+        Start(Settings())
+        Act(Sub() Main.CheckBox1.Checked = True)
+        File.Copy(Picture("one.jpg", 200), Transient & "de_JA2ABC-one.jpg", True)
+        File.Copy(Transient & "de_JA2ABC-one.jpg", Transient & "image1", True)
+        File.WriteAllText(Transient & "tod", "PUT Dummyde_JA2ABC-one.jpg+++    1dB ok." & vbCrLf)
+        Act(Sub()
+                Hidden("watcher3_Changed", Nothing, New FileSystemEventArgs(WatcherChangeTypes.Created, Transient, "tod"))
+                Main.BackgroundWorker1.RunWorkerAsync()
+                Hidden("Timer2_Tick", Nothing, EventArgs.Empty)
+            End Sub)
+        WaitForStatus("Upload Finished")
     End Sub
 
     <Fact>
@@ -162,6 +190,15 @@ Public Class RuleTests
         Dim viewer = WaitFor(Function() Shown(Of Form6)())
         Assert.Equal(New Size(640, 510), Read(Function() viewer.Size))
         Assert.Equal({"", "", "<p>kept</p>", ""}, File.ReadAllLines(Folder & "tempW/tempX.html"))
+        ' A hybrid page naming a picture that is not on the server.
+        Act(Sub() viewer.Close())
+        File.WriteAllText(page, "***FMT***=" & Form1.EncryptString("http://localhost/user/missing.jpg", "kitasouma") & "A")
+        File.Delete(Folder & "tempW/EasyPal.jpg")
+        Act(Sub()
+                EasyPalFront.My.MyProject.Forms.Form6.Text = page
+                EasyPalFront.My.MyProject.Forms.Form6.Show()
+            End Sub)
+        Assert.Equal("EasyPal No Data !!! ", Read(Function() WaitFor(Function() Shown(Of Form6)()).Text))
     End Sub
 
     <Fact>
@@ -206,6 +243,8 @@ Public Class RuleTests
         Assert.Equal("Not working Hybdrid Server !!!", Press(Main.Button7))
         Act(Sub() Main.TextBox15.Text = "xxx.yyy.zzz")
         Act(Sub() Main.RadioButton1.Checked = True)
+        Assert.Equal("Set your URL !!!", Press(Main.Button7))
+        Act(Sub() Main.TextBox15.Text = "")
         Assert.Equal("Set your URL !!!", Press(Main.Button7))
         Assert.Equal("Set your server, ID and password", Act(Sub()
                                                                 Main.RadioButton1.Checked = False
