@@ -72,8 +72,6 @@ Partial Public Class Form1
         Dim G As Graphics = Graphics.FromImage(Me.PictureBox1.Image)
         Dim F As New System.Drawing.Font(TextBox11.Font, TextBox11.Font.Style)
         Dim messageX As String
-        Dim xx As Integer
-        Dim yy As Integer
 
         messageX = "EasyPal HTML/Video de " & TextBox1.Text
         TextBox11.Text = messageX
@@ -262,7 +260,6 @@ l0:
     End Sub
 
     Private Sub UpLoad_FTP(ByVal ID As String, ByVal Pass As String, ByVal MyFile As String, ByVal ToFile As String)
-        Dim upFile As String = MyFile
         Dim u As New Uri(ToFile)
         Dim ftpReq As FtpWebRequest = CType(WebRequest.Create(u), FtpWebRequest)
         ftpReq.Credentials = New NetworkCredential(ID, Pass)
@@ -276,7 +273,7 @@ l0:
         End If
 
         Using reqStrm As Stream = ftpReq.GetRequestStream()
-            Using fs As New FileStream(upFile, FileMode.Open, FileAccess.Read)
+            Using fs As New FileStream(MyFile, FileMode.Open, FileAccess.Read)
                 Dim buffer(1023) As Byte
                 While True
                     Dim readSize As Integer = fs.Read(buffer, 0, buffer.Length)
@@ -295,8 +292,7 @@ l0:
     Private Sub TextBox9_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox9.TextChanged
         Dim ijk As Integer
         ijk = Me.TextBox7.Text.Length
-        Dim enc7 As System.Text.Encoding = System.Text.Encoding.Default
-        Dim writer7 As New System.IO.StreamWriter(my_Path & "\EasyPal.dat", False, enc7)
+        Dim writer7 As New System.IO.StreamWriter(my_Path & "\EasyPal.dat", False, System.Text.Encoding.Default)
         writer7.WriteLine(Me.TextBox9.Text)
         writer7.WriteLine(Me.TextBox7.Text.Substring(0, Math.Max(ijk - 2, 0)))
         writer7.Close()
@@ -449,7 +445,6 @@ l0:
     Private Sub watcher_Changed(ByVal source As Object, _
         ByVal e As System.IO.FileSystemEventArgs)
         'イベントハンドラーのコード
-        Dim dtt As Date = Now
 
         Select Case e.ChangeType
             Case WatcherChangeTypes.Changed
@@ -554,10 +549,8 @@ l0:
                 If File.Exists(EasyFile5) Then
                     Dim stRead As StreamReader = New StreamReader(EasyFile5, System.Text.Encoding.Default)
                     Dim stDat As String
-                    Dim ss1 As Integer
-                    Dim ss2 As Integer
-                    Dim ss3 As Integer
-                    Dim ss4 As Integer
+                    Dim snrStart As Integer
+                    Dim callEnd As Integer
                     Do
                         stDat = stRead.ReadLine()
 
@@ -565,30 +558,24 @@ l0:
 
                         s = UCase(stDat)
                         If s.Contains("PUT") And s.Contains(".CMD") Then
-                            ss1 = stDat.IndexOf("+++.")
-                            ss2 = stDat.Length
-                            ss3 = stDat.IndexOf(" -")
+                            snrStart = stDat.IndexOf(" -")
 
                             Dim callStart As Integer = stDat.IndexOf("-")
-                            ss4 = s.IndexOf(".CMD+")
+                            callEnd = s.IndexOf(".CMD+")
                             Dim picStart As Integer = stDat.IndexOf("Dummy")
                             Dim picEnd As Integer = stDat.IndexOf("+++")
 
-                            If ss3 >= 0 AndAlso ss3 + 6 <= stDat.Length _
-                                AndAlso callStart >= 0 AndAlso ss4 > callStart AndAlso ss4 <= stDat.Length _
+                            If snrStart >= 0 AndAlso snrStart + 6 <= stDat.Length _
+                                AndAlso callStart >= 0 AndAlso callEnd > callStart AndAlso callEnd <= stDat.Length _
                                 AndAlso picStart >= 0 AndAlso picEnd >= picStart + 5 Then
 
-                                HisSNRc = Trim(stDat.Substring(ss3, 6))
+                                HisSNRc = Trim(stDat.Substring(snrStart, 6))
                                 TextBox7.Text = HisSNRc
-                                ss3 = callStart
-                                HisCallc = stDat.Substring(ss3 + 1, ss4 - ss3 - 1)
+                                HisCallc = stDat.Substring(callStart + 1, callEnd - callStart - 1)
                                 TextBox9.Text = HisCallc
                                 Me.TextBox9.Refresh()
 
-                                ss1 = picStart
-                                ss2 = picEnd
-
-                                HisPicture = stDat.Substring(ss1 + 5, ss2 - ss1 - 5)
+                                HisPicture = stDat.Substring(picStart + 5, picEnd - picStart - 5)
                             End If
 
                         End If
@@ -676,7 +663,6 @@ l0:
     End Sub
     Private Sub Check_EasyPal_Server()
         Dim client As WebClient = New WebClient
-        Dim strDat As String = ""
         Try
             client.DownloadFile("http://server.example/checkfile/pal.txt", my_Path & "\tempW\temp.txt")
             client.Dispose()
@@ -686,7 +672,6 @@ l0:
 
 
         Catch ex As Exception
-            strDat = ex.Message
             Err.Clear()
 
         End Try

@@ -228,7 +228,6 @@ Partial Public Class Form1
         '各種オブジェクトの用意
         'FileStreamオブジェクトを作成する
 
-        Dim myFile2 = myFile
         Dim uri As New Uri(FTPDIR)
         Dim ftpReq As System.Net.FtpWebRequest = _
             DirectCast(System.Net.WebRequest.Create(uri), System.Net.FtpWebRequest)
@@ -254,7 +253,7 @@ Partial Public Class Form1
         '送信するデータのStreamを取得する
         Using reqStrm As System.IO.Stream = ftpReq.GetRequestStream()
             'アップロードするファイルを開く
-            Using fs As New System.IO.FileStream(myFile2, System.IO.FileMode.Open, _
+            Using fs As New System.IO.FileStream(myFile, System.IO.FileMode.Open, _
                 System.IO.FileAccess.Read)
 
                 Dim csize As Integer
@@ -324,12 +323,9 @@ Partial Public Class Form1
     Sub MyFile_Check()
         Dim File_Nam3 As String
         Dim File_FTP As String
-        Dim MY_folder As String
-        MY_folder = FTP_Folder
-        Dim wc = New System.Net.WebClient()
         Dim wlc As New System.Net.WebClient()
         wlc.Encoding = System.Text.Encoding.Default
-        File_FTP = wlc.DownloadString(MY_folder)
+        File_FTP = wlc.DownloadString(FTP_Folder)
         wlc.Dispose()
         ' The first character of the downloaded text is a digit. "0" means no photo subfolder.
         ' Otherwise the second character picks the folder letter. Example: "31" gives "imageA_3/",
@@ -387,10 +383,9 @@ Partial Public Class Form1
         Dim ftpRes As System.Net.FtpWebResponse = Nothing
 
         'ディレクトリ作成をするURIを指定して、FtpWebRequestを作成
-        Dim uri As String = Dir
         Try
             ftpReq = DirectCast( _
-                System.Net.WebRequest.Create(uri), _
+                System.Net.WebRequest.Create(Dir), _
                 System.Net.FtpWebRequest)
 
             'ユーザー名とパスワードを設定
@@ -538,8 +533,6 @@ Partial Public Class Form1
 
     Private Sub Check_Report_Server()
 
-        Dim wc = New System.Net.WebClient()
-        Dim C2
         Dim Report As String = ""
         Dim wlc As New System.Net.WebClient()
 
@@ -619,7 +612,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Report_Read()
-        Dim wc = New System.Net.WebClient()
         Dim D1A As Integer
         Dim D1B As Integer
         Dim D2 As Integer
@@ -776,7 +768,6 @@ Partial Public Class Form1
         Dim ID As String
         Dim Pass As String
         Dim FTPDIR As String = ""
-        Dim myFile2 = bb
 
 
         If Report_Status = 1 Then
@@ -792,7 +783,7 @@ Partial Public Class Form1
         End If
 
 
-        Dim uri As New Uri(FTPDIR & myFile2)
+        Dim uri As New Uri(FTPDIR & bb)
         Dim ftpReq As System.Net.FtpWebRequest = _
             DirectCast(System.Net.WebRequest.Create(uri), System.Net.FtpWebRequest)
 

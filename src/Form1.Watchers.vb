@@ -176,10 +176,9 @@ end1:
                 Watch_Stop2()
                 ' With CheckBox9 unchecked the watcher stays stopped.
                 If CheckBox9.Checked Then
-                    Dim validate As String = e.FullPath
                     ' Only all-lower or all-upper ".cmd" is matched; mixed case falls to the else
                     ' branch.
-                    If validate.Contains(".CMD") Or validate.Contains(".cmd") Then
+                    If e.FullPath.Contains(".CMD") Or e.FullPath.Contains(".cmd") Then
                         report_count = 0
                         TabControl1.SelectedIndex = 3
                         Timer12.Enabled = True

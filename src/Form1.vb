@@ -725,7 +725,6 @@ err1:
     End Sub
     Public Sub digisite_rename(ByVal Image1 As String, ByVal image2 As String)
         Dim currentFileNameUri As New Uri(Image1)
-        Dim newFileName As String = image2
         Dim renameRequest As FtpWebRequest
         renameRequest = WebRequest.Create(currentFileNameUri)
         ' Errors are ignored so that a missing slot does not stop the rotation. A server holding
@@ -735,7 +734,7 @@ err1:
         renameRequest.Method = WebRequestMethods.Ftp.Rename
         ' RenameTo takes a bare file name, which the server resolves in the source file's folder.
         ' Image1 must therefore be a full ftp URI, and image2 only a name.
-        renameRequest.RenameTo = newFileName
+        renameRequest.RenameTo = image2
         Dim renameResponse As FtpWebResponse = CType( _
             renameRequest.GetResponse, FtpWebResponse)
         renameResponse.Close()

@@ -20,18 +20,10 @@ Public Class Form2
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Dim myWebClient As New WebClient() '入れた
-        Dim Title_Name As String '入れた
         Dim i As Integer
         Dim buf As String
-        Dim fCount As Integer
         Dim URL_Name As String
         Dim j As Integer
-        Dim obj
-        Dim Loc As Integer
-        Dim Loc_Length As Integer
-        Dim Loc2 As Integer
-        Dim Loc2_Length As Integer
-        Dim W(10) As Integer
         Cursor = Cursors.WaitCursor
 
         KindOfPics = 0
@@ -92,7 +84,6 @@ Public Class Form2
 
         ' The caller must set Text to a URL or file path before the form loads. Text is replaced
         ' later.
-        Title_Name = Text
         URL_Name = Text
 
         If URL_Name = "" Then
@@ -338,7 +329,6 @@ NoPicture:
         PictureBox2.Image = New Bitmap(loaded)
         loaded.Dispose()
         fs.Close()
-        Dim k As Single
     End Sub
 
 

@@ -549,7 +549,6 @@ WWW:
     End Sub
 
     Sub UpLoad(ID As String, PSS As String, FTPDIR As String, myFile As String)
-        Dim sch As String = myFile
         Dim uri As New Uri(FTPDIR)
         Dim req As FtpWebRequest = DirectCast(FtpWebRequest.Create(uri), FtpWebRequest)
         req.Credentials = New NetworkCredential(ID, PSS)
@@ -563,7 +562,7 @@ WWW:
         End If
         Using reqStream As Stream = req.GetRequestStream()
             Using fs As FileStream = _
-              New FileStream(sch, FileMode.Open, FileAccess.Read)
+              New FileStream(myFile, FileMode.Open, FileAccess.Read)
                 Dim buffer As Byte() = New Byte(1023) {}
                 Dim readSize As Integer
                 Do While True
@@ -580,13 +579,12 @@ WWW:
             FileCopy(my_Path & "\tempW\EasyPal.jpg", myfolder & "\msgpal.jpg")
         Else
             Dim image_rectangle As Rectangle = New Rectangle(Me.Left, Me.Top, Me.Width, Me.Height)
-            Dim screen_rectangle As Rectangle = Screen.PrimaryScreen.WorkingArea
             Dim bit As Bitmap = New Bitmap(Me.Width, Me.Height, Imaging.PixelFormat.Format32bppArgb)
             Dim g As Graphics = Graphics.FromImage(bit)
             Try
                 g.CopyFromScreen(Me.Left, Me.Top, 0, 0, image_rectangle.Size, CopyPixelOperation.SourceCopy)
             Finally
-                If Not g Is Nothing Then CType(g, IDisposable).Dispose()
+                If Not g Is Nothing Then g.Dispose()
             End Try
             Dim image_file_name As String = myfolder & "\msgpal.jpg"
             PictureBox1.Image = bit
