@@ -787,7 +787,6 @@ err1:
         Me.ProgressBar1.Value = e.ProgressPercentage
     End Sub
     Private Sub snr_write()
-        ' STEP 1: Open file.
         Dim dt As DateTime = DateTime.Now
         ' The caption is appended as text after the image bytes in image10. It must run after
         ' image10 is copied and before the upload reads it.
@@ -801,9 +800,7 @@ err1:
         Else
             mytext = "***" + HisCallc + " CMD HYBRID *SNR " + HisSNRc + "*" + Format(dt, "MM/dd/yy HH:mm")
         End If
-        ' STEP 2: Write line to end of file.
         stream.WriteLine(mytext)
-        ' STEP 3: Close the stream.
         stream.Close()
     End Sub
 #Region "Timer3"
