@@ -290,12 +290,12 @@ l0:
     End Sub
 
     Private Sub TextBox9_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox9.TextChanged
-        Dim ijk As Integer
-        ijk = Me.TextBox7.Text.Length
-        Dim writer7 As New System.IO.StreamWriter(my_Path & "\EasyPal.dat", False, System.Text.Encoding.Default)
-        writer7.WriteLine(Me.TextBox9.Text)
-        writer7.WriteLine(Me.TextBox7.Text.Substring(0, Math.Max(ijk - 2, 0)))
-        writer7.Close()
+        Dim snrLength As Integer
+        snrLength = Me.TextBox7.Text.Length
+        Dim writer As New System.IO.StreamWriter(my_Path & "\EasyPal.dat", False, System.Text.Encoding.Default)
+        writer.WriteLine(Me.TextBox9.Text)
+        writer.WriteLine(Me.TextBox7.Text.Substring(0, Math.Max(snrLength - 2, 0)))
+        writer.Close()
     End Sub
 
     Private Sub Note_Read()
@@ -325,19 +325,19 @@ l0:
 
         Dim myHandle1 As Long
         Dim myHandle2 As Long
-        Dim My_Header As String
+        Dim Window_Class As String
 
-        My_Header = "TForm1"
+        Window_Class = "TForm1"
 
-        Dim My_header1 As String = "EasyPal" & " - " & TextBox1.Text & " - Ver:07/OCT/2014  - HYBRID TX "
+        Dim Window_Title As String = "EasyPal" & " - " & TextBox1.Text & " - Ver:07/OCT/2014  - HYBRID TX "
 
-        myHandle1 = FindWindow(My_Header, My_header1)
+        myHandle1 = FindWindow(Window_Class, Window_Title)
         myHandle2 = FindWindowEx(CType(myHandle1, Integer), 0, "TTabbedNotebook", "")
 
 
         If (myHandle1 = 0) Then
-            My_header1 = "EasyPal" & " - " & TextBox1.Text & " - Ver:07/OCT/2014  "
-            myHandle1 = FindWindow(My_Header, My_header1)
+            Window_Title = "EasyPal" & " - " & TextBox1.Text & " - Ver:07/OCT/2014  "
+            myHandle1 = FindWindow(Window_Class, Window_Title)
             myHandle2 = FindWindowEx(CType(myHandle1, Integer), 0, "TTabbedNotebook", "")
         End If
 
@@ -681,24 +681,24 @@ l0:
 
         If File.Exists(my_Path & "\tempW\now.txt") Then
             Dim stRead As StreamReader = New StreamReader(my_Path & "\tempW\now.txt", System.Text.Encoding.Default)
-            Dim ou As String
+            Dim stDat As String
             Do
-                ou = stRead.ReadLine()
-                If ou Is Nothing Then Exit Do
+                stDat = stRead.ReadLine()
+                If stDat Is Nothing Then Exit Do
                 jj = jj + 1
                 If jj = 1 Then
-                    Easy_FTP = ou
+                    Easy_FTP = stDat
                 End If
                 If jj = 2 Then
-                    Easy_ID = ou
+                    Easy_ID = stDat
                 End If
                 If jj = 3 Then
-                    Easy_Pass = ou
+                    Easy_Pass = stDat
                 End If
                 If jj = 4 Then
-                    Easy_URL = ou
+                    Easy_URL = stDat
                 End If
-            Loop Until ou Is Nothing   'ファイルから読み込んだ文字列がなくなるまで繰り返し
+            Loop Until stDat Is Nothing   'ファイルから読み込んだ文字列がなくなるまで繰り返し
             stRead.Close()
 
         End If
@@ -762,19 +762,19 @@ l0:
 
         Dim myHandle1 As Long
         Dim myHandle2 As Long
-        Dim My_Header As String
+        Dim Window_Class As String
 
-        My_Header = "TForm1"
+        Window_Class = "TForm1"
 
-        Dim My_header1 As String = "EasyPal" & " - " & TextBox1.Text & " - Ver:07/OCT/2014  - HYBRID TX "
+        Dim Window_Title As String = "EasyPal" & " - " & TextBox1.Text & " - Ver:07/OCT/2014  - HYBRID TX "
 
-        myHandle1 = FindWindow(My_Header, My_header1)
+        myHandle1 = FindWindow(Window_Class, Window_Title)
         myHandle2 = FindWindowEx(CType(myHandle1, Integer), 0, "TTabbedNotebook", "")
 
 
         If (myHandle1 = 0) Then
-            My_header1 = "EasyPal" & " - " & TextBox1.Text & " - Ver:07/OCT/2014  "
-            myHandle1 = FindWindow(My_Header, My_header1)
+            Window_Title = "EasyPal" & " - " & TextBox1.Text & " - Ver:07/OCT/2014  "
+            myHandle1 = FindWindow(Window_Class, Window_Title)
             myHandle2 = FindWindowEx(CType(myHandle1, Integer), 0, "TTabbedNotebook", "")
         End If
 

@@ -9,76 +9,76 @@ Partial Public Class Form1
 
     Private Sub EasyPal_HTML3()
 
-        Dim File_Nam7 As String
-        Dim aaa As String
+        Dim Site_URL As String
+        Dim Cmd_Text As String
 
 
         Dim rnd As New Random()
-        Dim sample_int As Integer
-        sample_int = rnd.Next(10)
+        Dim Key_No As Integer
+        Key_No = rnd.Next(10)
 
         If Server_No = 0 Then
             Dim string_length As Integer
             string_length = TextBox15.Text.Length
             If TextBox15.Text.Substring(string_length - 1, 1) = "/" Then
                 If TextBox13.Text <> "" Then
-                    File_Nam7 = "http://" & TextBox15.Text & TextBox13.Text & "/"
+                    Site_URL = "http://" & TextBox15.Text & TextBox13.Text & "/"
                 Else
-                    File_Nam7 = "http://" & TextBox15.Text
+                    Site_URL = "http://" & TextBox15.Text
                 End If
             Else
                 If TextBox13.Text <> "" Then
 
 
-                    File_Nam7 = "http://" & TextBox15.Text & "/" & TextBox13.Text & "/"
+                    Site_URL = "http://" & TextBox15.Text & "/" & TextBox13.Text & "/"
                 Else
-                    File_Nam7 = "http://" & TextBox15.Text & "/"
+                    Site_URL = "http://" & TextBox15.Text & "/"
                 End If
 
             End If
 
-            aaa = File_Nam7 & Photo_Folder & TextBox1.Text & ".jpg"
-            Label16.Text = aaa
+            Cmd_Text = Site_URL & Photo_Folder & TextBox1.Text & ".jpg"
+            Label16.Text = Cmd_Text
             Button11.Enabled = True
         Else
 
             HisCall = TextBox1.Text
             ' The HYBRID command carries only the call plus "/HYBRID", with no URL.
-            aaa = TextBox1.Text & "/HYBRID"
-            Label16.Text = aaa
+            Cmd_Text = TextBox1.Text & "/HYBRID"
+            Label16.Text = Cmd_Text
             Button11.Enabled = True
 
         End If
 
 
-        Dim msg51 As String
+        Dim Encrypted As String
 
         ' One of the passwords is picked at random. The letter appended after the Base64 text
         ' names which password encrypted it, and a Base64 string never contains a letter in that
         ' position after its "=" padding. rnd.Next(10) returns 0 to 9.
-        Select Case sample_int
+        Select Case Key_No
             Case 0
-                msg51 = EncryptString(aaa, "kitasouma") & "A"
+                Encrypted = EncryptString(Cmd_Text, "kitasouma") & "A"
             Case 1
-                msg51 = EncryptString(aaa, "tonemachi") & "B"
+                Encrypted = EncryptString(Cmd_Text, "tonemachi") & "B"
             Case 2
-                msg51 = EncryptString(aaa, "ibarakiken") & "C"
+                Encrypted = EncryptString(Cmd_Text, "ibarakiken") & "C"
             Case 3
-                msg51 = EncryptString(aaa, "eastjapan") & "D"
+                Encrypted = EncryptString(Cmd_Text, "eastjapan") & "D"
             Case 4
-                msg51 = EncryptString(aaa, "fukawa") & "E"
+                Encrypted = EncryptString(Cmd_Text, "fukawa") & "E"
             Case 5
-                msg51 = EncryptString(aaa, "fusaeki") & "F"
+                Encrypted = EncryptString(Cmd_Text, "fusaeki") & "F"
             Case 6
-                msg51 = EncryptString(aaa, "inzaisi") & "G"
+                Encrypted = EncryptString(Cmd_Text, "inzaisi") & "G"
             Case 7
-                msg51 = EncryptString(aaa, "chibaken") & "H"
+                Encrypted = EncryptString(Cmd_Text, "chibaken") & "H"
             Case 8
-                msg51 = EncryptString(aaa, "koutouku") & "I"
+                Encrypted = EncryptString(Cmd_Text, "koutouku") & "I"
             Case 9
-                msg51 = EncryptString(aaa, "sinonomebasi") & "J"
+                Encrypted = EncryptString(Cmd_Text, "sinonomebasi") & "J"
             Case 10
-                msg51 = EncryptString(aaa, "kachidokibasi") & "K"
+                Encrypted = EncryptString(Cmd_Text, "kachidokibasi") & "K"
         End Select
 
         'ファイル作成
@@ -87,7 +87,7 @@ Partial Public Class Form1
          System.Text.Encoding.Default)
         ' The file is named after the call and overwritten each time. Its single line is
         ' "***FMT***=", then the Base64 text, then the key letter.
-        wrtr.WriteLine("***FMT***=" & msg51)
+        wrtr.WriteLine("***FMT***=" & Encrypted)
         wrtr.Close()
 
     End Sub
@@ -321,7 +321,7 @@ Partial Public Class Form1
 
 
     Sub MyFile_Check()
-        Dim File_Nam3 As String
+        Dim Photo_Dir As String
         Dim File_FTP As String
         Dim wlc As New System.Net.WebClient()
         wlc.Encoding = System.Text.Encoding.Default
@@ -365,13 +365,13 @@ Partial Public Class Form1
             End If
 
             Dim cred As New NetworkCredential(TextBox3.Text, TextBox4.Text)
-            File_Nam3 = ("ftp://" & TextBox2.Text & "/" & TextBox13.Text & "/" & Photo_Folder)
+            Photo_Dir = ("ftp://" & TextBox2.Text & "/" & TextBox13.Text & "/" & Photo_Folder)
             ' A missing photo folder is created. Make_myDir ignores every failure, including a
             ' folder that already exists.
-            If dirExists(cred, File_Nam3) Then
+            If dirExists(cred, Photo_Dir) Then
 
             Else
-                Make_myDir(TextBox3.Text, TextBox4.Text, File_Nam3)
+                Make_myDir(TextBox3.Text, TextBox4.Text, Photo_Dir)
             End If
         End If
 
@@ -577,16 +577,16 @@ Partial Public Class Form1
     Private Sub TextBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
         MyCall = TextBox1.Text
     End Sub
-    Private Sub Send_Report(ByVal a As String, ByVal b As String, ByVal c As String)
+    Private Sub Send_Report(ByVal To_Call As String, ByVal From_Call As String, ByVal SNR As String)
 
 
         Dim wrtr As System.IO.StreamWriter
         Dim Filename_MS As String
 
-        ' The report is carried entirely by the file name, "a_b c", and the body is only "Dummy".
-        ' Report_Read later keeps the names whose text before the first "_" equals MyCall, so a
-        ' must be the receiving call.
-        Filename_MS = a & "_" & b & " " & c
+        ' The report is carried entirely by the file name, "To_Call_From_Call SNR", and the body is
+        ' only "Dummy". Report_Read later keeps the names whose text before the first "_" equals
+        ' MyCall, so To_Call is the call that the report goes to.
+        Filename_MS = To_Call & "_" & From_Call & " " & SNR
         wrtr = New System.IO.StreamWriter(my_Path & "\tempW\" & Filename_MS, False, _
     System.Text.Encoding.Default)
 
@@ -597,16 +597,16 @@ Partial Public Class Form1
 
 
     End Sub
-    Private Sub Transfer_Report(ByVal a As String)
+    Private Sub Transfer_Report(ByVal Report_File As String)
 
         Me.Cursor = Cursors.WaitCursor
         ' The server status is re-read before every upload. When it reads 0, Report_Status is left
         ' as it was.
         Check_Report_Server()
         If Report_Status = 1 Then
-            Upload_JPG(Report_ID, Report_Pass, Report_FTP & a, my_Path & "\tempW\" & a)
+            Upload_JPG(Report_ID, Report_Pass, Report_FTP & Report_File, my_Path & "\tempW\" & Report_File)
         ElseIf Report_Status = 2 Then
-            Upload_JPG(Report_ID2, Report_Pass2, Report_FTP2 & a, my_Path & "\tempW\" & a)
+            Upload_JPG(Report_ID2, Report_Pass2, Report_FTP2 & Report_File, my_Path & "\tempW\" & Report_File)
         End If
         Me.Cursor = Cursors.Default
     End Sub
@@ -763,7 +763,7 @@ Partial Public Class Form1
     ''' A failed delete is skipped without a message. With Report_Status other than 1 or 2, nothing
     ''' is deleted.
     ''' </summary>
-    Sub Report_Delete(ByVal bb As String)
+    Sub Report_Delete(ByVal Report_File As String)
         On Error Resume Next
         Dim ID As String
         Dim Pass As String
@@ -783,7 +783,7 @@ Partial Public Class Form1
         End If
 
 
-        Dim uri As New Uri(FTPDIR & bb)
+        Dim uri As New Uri(FTPDIR & Report_File)
         Dim ftpReq As System.Net.FtpWebRequest = _
             DirectCast(System.Net.WebRequest.Create(uri), System.Net.FtpWebRequest)
 
@@ -922,35 +922,35 @@ AtoL:
     End Sub
     Private Sub TransferToEasyPal()
 
-        Dim WinHandle4 As Integer
-        Dim handle5 As Integer
-        Dim x As String
-        x = "TForm1"
-        Dim v1 As String
-        v1 = "Easy" & "Pal - " & MyCall & " - Ver:07/OCT/2014  - HYBRID TX "
+        Dim myHandle1 As Integer
+        Dim myHandle2 As Integer
+        Dim Window_Class As String
+        Window_Class = "TForm1"
+        Dim Window_Title As String
+        Window_Title = "Easy" & "Pal - " & MyCall & " - Ver:07/OCT/2014  - HYBRID TX "
 
         ' The window title must match exactly, including MyCall. The HYBRID TX title is tried
         ' first and the plain title second.
-        WinHandle4 = FindWindow(x, v1)
-        handle5 = FindWindowEx(WinHandle4, 0, "TTabbedNotebook", "")
-        If WinHandle4 = 0 Then
+        myHandle1 = FindWindow(Window_Class, Window_Title)
+        myHandle2 = FindWindowEx(myHandle1, 0, "TTabbedNotebook", "")
+        If myHandle1 = 0 Then
 
-            x = "TForm1"
+            Window_Class = "TForm1"
 
-            v1 = "Easy" & "Pal - " & MyCall & " - Ver:07/OCT/2014  "
+            Window_Title = "Easy" & "Pal - " & MyCall & " - Ver:07/OCT/2014  "
 
-            WinHandle4 = FindWindow(x, v1)
-            ' handle5 is looked up again so that it belongs to whichever window was found.
-            handle5 = FindWindowEx(WinHandle4, 0, "TTabbedNotebook", "")
+            myHandle1 = FindWindow(Window_Class, Window_Title)
+            ' myHandle2 is looked up again so that it belongs to whichever window was found.
+            myHandle2 = FindWindowEx(myHandle1, 0, "TTabbedNotebook", "")
         End If
-        If WinHandle4 <> 0 Then
+        If myHandle1 <> 0 Then
 
             ' Clip_Board_Copy runs before both messages are sent.
             Clip_Board_Copy()
 
 
-            SendMessage(handle5, 4912, 1, 0)
-            SendMessage(WinHandle4, 273, 209, 0)
+            SendMessage(myHandle2, 4912, 1, 0)
+            SendMessage(myHandle1, 273, 209, 0)
 
         Else
             If CheckBox1.Checked = True Then

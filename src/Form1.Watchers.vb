@@ -39,9 +39,9 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Timer11_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer11.Tick
-        Dim ex As Date = Date.Now()
+        Dim dt As Date = Date.Now()
         ' Gives 14 digits, year down to second, followed by "_".
-        datt = Format(ex, "yyyyMMddHHmmss") & "_"
+        datt = Format(dt, "yyyyMMddHHmmss") & "_"
         ' One-shot: the timer disables itself on each tick.
         Timer11.Enabled = False
         PictureBox6.Visible = False
@@ -343,17 +343,17 @@ end1:
                         objReader3.Close()
                         If KindofPicture = 0 Then
                             If UU.Contains("PUT ") And (UU.Contains(".JPG") Or UU.Contains(".MP4") Or UU.Contains(".JP2") Or UU.Contains(".GIF") Or UU.Contains(".WMV") Or UU.Contains(".HTML") Or UU.Contains(".CMD")) Then
-                                Dim comma, point, length2, minus As Integer
+                                Dim dummyPos, plusPos, length2, minusPos As Integer
                                 ' The name starts 8 characters after "Dummyde_" and ends before
-                                ' "+++". For "PUT Dummyde_AB1-pic.jpg+++", comma = 4, point = 23,
-                                ' so 11 characters give "AB1-pic.jpg" and HisPicture becomes
+                                ' "+++". For "PUT Dummyde_AB1-pic.jpg+++", dummyPos = 4, plusPos =
+                                ' 23, so 11 characters give "AB1-pic.jpg" and HisPicture becomes
                                 ' "de_AB1-pic.jpg".
-                                comma = UU.IndexOf("DUMMYDE_")
-                                point = LL.IndexOf("+++")
+                                dummyPos = UU.IndexOf("DUMMYDE_")
+                                plusPos = LL.IndexOf("+++")
                                 length2 = LL.Length
-                                minus = LL.IndexOf("-")
-                                HisPicture = "de_" & LL.Substring(comma + 8, point - comma - 8)
-                                HisURL = LL.Substring(comma + 8, point - comma - 8)
+                                minusPos = LL.IndexOf("-")
+                                HisPicture = "de_" & LL.Substring(dummyPos + 8, plusPos - dummyPos - 8)
+                                HisURL = LL.Substring(dummyPos + 8, plusPos - dummyPos - 8)
                                 ' The signal level is the 6 characters that start 10 from the end,
                                 ' trimmed. For a 60-character line that is positions 50 to 55, so
                                 ' the line needs at least 10 characters.
@@ -361,7 +361,7 @@ end1:
                                 ' The call sign runs up to the first "-" in the whole line, "AB1"
                                 ' in the example above. The line must hold no "-" before
                                 ' "Dummyde_", or the length goes negative and Substring throws.
-                                HisCall = LL.Substring(comma + 8, minus - comma - 8)
+                                HisCall = LL.Substring(dummyPos + 8, minusPos - dummyPos - 8)
                                 TextBox5.Text = HisPicture
                                 ' if jp2 to jpg
                                 HTTP_File = myfolder & "\" & HisPicture

@@ -23,7 +23,7 @@ Public Class Form2
         Dim i As Integer
         Dim buf As String
         Dim URL_Name As String
-        Dim j As Integer
+        Dim Slash_Pos As Integer
         Cursor = Cursors.WaitCursor
 
         KindOfPics = 0
@@ -164,8 +164,8 @@ Public Class Form2
                             End If
                         ElseIf Now_HTML.Contains(".jpg") = True Then
                             WebBrowser1.Visible = False
-                            Dim temp111
-                            temp111 = ""
+                            Dim Download_Error
+                            Download_Error = ""
                             ' The download overwrites the single temp file each time. The tempW
                             ' folder must already exist, or the download fails and the no-picture
                             ' path runs.
@@ -174,12 +174,12 @@ Public Class Form2
                                 myWebClient.DownloadFile(Now_HTML, my_Path & "\tempW\EasyPal.jpg")
                                 myWebClient.Dispose()
                             Catch ex As Exception
-                                temp111 = ex.Message
+                                Download_Error = ex.Message
                                 Err.Clear()
                                 Form1.TextBox10.Text = "No Picture in your server"
                             End Try
 
-                            If temp111 = "" Then
+                            If Download_Error = "" Then
                                 Load_Pic()
                                 PictureBox2.Dock = DockStyle.Fill
                                 PictureBox2.Visible = True
@@ -194,23 +194,23 @@ Public Class Form2
 
                             '2014.9.11 HYbridの時の処理
                             WebBrowser1.Visible = False
-                            Dim temp111
-                            temp111 = ""
-                            ' The "/HYBRID" check guarantees j is at least 0. Example:
+                            Dim Download_Error
+                            Download_Error = ""
+                            ' The "/HYBRID" check guarantees Slash_Pos is at least 0. Example:
                             ' "abc/HYBRID" downloads Easy_URL & "abc.jpg".
-                            j = Now_HTML.IndexOf("/")
+                            Slash_Pos = Now_HTML.IndexOf("/")
                             Try
                                 '「http://hoge.png」の画像を「hoge.png」というファイル名で保存
-                                myWebClient.DownloadFile(Easy_URL & Now_HTML.Substring(0, j) & ".jpg", my_Path & "\tempW\EasyPal.jpg")
+                                myWebClient.DownloadFile(Easy_URL & Now_HTML.Substring(0, Slash_Pos) & ".jpg", my_Path & "\tempW\EasyPal.jpg")
 
                                 myWebClient.Dispose()
                             Catch ex As Exception
-                                temp111 = ex.Message
+                                Download_Error = ex.Message
                                 Err.Clear()
                                 Form1.TextBox10.Text = "No Picture in your server"
                             End Try
 
-                            If temp111 = "" Then
+                            If Download_Error = "" Then
                                 Load_Pic()
                                 PictureBox2.Dock = DockStyle.Fill
                                 PictureBox2.Visible = True
@@ -319,11 +319,11 @@ NoPicture:
 
     End Sub
 
-    Private Sub Picture_Read(ByVal aa As String)
+    Private Sub Picture_Read(ByVal File_Name As String)
 
         ' A missing file still throws, so callers check File.Exists first. A decode error is
         ' ignored and the stream is still closed.
-        Dim fs As New FileStream(aa, FileMode.Open, FileAccess.Read)
+        Dim fs As New FileStream(File_Name, FileMode.Open, FileAccess.Read)
         On Error Resume Next
         Dim loaded As Image = Image.FromStream(fs)
         PictureBox2.Image = New Bitmap(loaded)
@@ -336,43 +336,43 @@ NoPicture:
         Close()
     End Sub
 
-    Private Sub Size_Change(ByVal mm As String)
-        Dim Chk_Computer As String
+    Private Sub Size_Change(ByVal File_Name As String)
+        Dim Line As String
         ' These are reset first, so a file without the marker or size lines leaves HTML_Status 0
         ' and both sizes 0. Callers test those values to skip decryption and resizing.
         HTML_Status = 0
         Disp_Width = 0
         Disp_Height = 0
 
-        If File.Exists(mm) Then
+        If File.Exists(File_Name) Then
             Dim sr As New System.IO.StreamReader _
-    (mm, System.Text.Encoding.Default)
+    (File_Name, System.Text.Encoding.Default)
             Do While True 'データがある間実行する
 
-                Chk_Computer = sr.ReadLine
-                If Chk_Computer Is Nothing Then Exit Do
+                Line = sr.ReadLine
+                If Line Is Nothing Then Exit Do
 
-                If Chk_Computer.Contains("/* W=") Or Chk_Computer.Contains("/* H=") Or Chk_Computer.Contains("/* R=") _
-                            Or UCase(Chk_Computer).Contains(".EXE") Then
-                    If Chk_Computer.Contains("/* W=") Then
-                        Disp_Width = Val(Chk_Computer.Substring(5, Len(Chk_Computer) - 5))
+                If Line.Contains("/* W=") Or Line.Contains("/* H=") Or Line.Contains("/* R=") _
+                            Or UCase(Line).Contains(".EXE") Then
+                    If Line.Contains("/* W=") Then
+                        Disp_Width = Val(Line.Substring(5, Len(Line) - 5))
                     End If
-                    If Chk_Computer.Contains("/* H=") Then
-                        Disp_Height = Val(Chk_Computer.Substring(5, Len(Chk_Computer) - 5))
+                    If Line.Contains("/* H=") Then
+                        Disp_Height = Val(Line.Substring(5, Len(Line) - 5))
                     End If
-                    If Chk_Computer.Contains("/* R=") Then
-                        Disp_Reduction = Chk_Computer.Substring(5, Len(Chk_Computer) - 5)
+                    If Line.Contains("/* R=") Then
+                        Disp_Reduction = Line.Substring(5, Len(Line) - 5)
                     End If
                 End If
 
-                If Chk_Computer.Contains("***FMT***=") Then
+                If Line.Contains("***FMT***=") Then
 
                     HTML_Status = 1
                     ' The marker must start the line and be followed by at least one character.
                     ' The last character goes to Now_No and the text between is New_HTML. Example:
                     ' "***FMT***=abcX" gives New_HTML "abc" and Now_No "X".
-                    New_HTML = Chk_Computer.Substring(10, Len(Chk_Computer) - 11)
-                    Now_No = Chk_Computer.Substring(Len(Chk_Computer) - 1, 1)
+                    New_HTML = Line.Substring(10, Len(Line) - 11)
+                    Now_No = Line.Substring(Len(Line) - 1, 1)
 
                 End If
             Loop

@@ -79,7 +79,7 @@ Public Class Form6
         Dim Reader As System.IO.StreamReader
         Dim Line As String
         Dim Client As New WebClient
-        Dim Kosuu As Integer
+        Dim Slash_Pos As Integer
 
         KindOfPics = 0
         Check_Picture = 0
@@ -205,18 +205,18 @@ Public Class Form6
                             End If
                         ElseIf Now_HTML.Contains(".jpg") Then
                             WebBrowser1.Visible = False
-                            Dim dx1 As Object
-                            dx1 = ""
+                            Dim Download_Error As Object
+                            Download_Error = ""
                             Try
                                 Client.Dispose()
                                 Client.DownloadFile(Now_HTML, my_Path & "\tempW\EasyPal.jpg")
                                 Client.Dispose()
                             Catch ex As Exception
-                                dx1 = ex.Message
+                                Download_Error = ex.Message
                                 Err.Clear()
                                 Form1.TextBox10.Text = "No Picture in your server"
                             End Try
-                            If dx1 <> "" Then GoTo WWW
+                            If Download_Error <> "" Then GoTo WWW
 
                             Load_Pic()
 
@@ -318,18 +318,18 @@ Public Class Form6
                             End If
                         ElseIf Now_HTML.Contains(".jpg") Then
                             WebBrowser1.Visible = False
-                            Dim dx1 As Object
-                            dx1 = ""
+                            Dim Download_Error As Object
+                            Download_Error = ""
                             Try
                                 Client.DownloadFile(Now_HTML, my_Path & "\tempW\EasyPal.jpg")
                                 Client.Dispose()
                             Catch ex As Exception
-                                dx1 = ex.Message
+                                Download_Error = ex.Message
                                 Err.Clear()
                                 Form1.TextBox10.Text = "No Picture in your server"
                             End Try
 
-                            If dx1 = "" Then
+                            If Download_Error = "" Then
                                 Load_Pic()
                                 PictureBox2.Dock = DockStyle.Fill
                                 PictureBox2.Visible = True
@@ -341,20 +341,20 @@ Public Class Form6
 
                         ElseIf Now_HTML.Contains("/HYBRID") Then
                             WebBrowser1.Visible = False
-                            Dim dx1 As Object
-                            dx1 = ""
-                            Kosuu = Now_HTML.IndexOf("/")
+                            Dim Download_Error As Object
+                            Download_Error = ""
+                            Slash_Pos = Now_HTML.IndexOf("/")
                             Try
                                 Client.Dispose()
-                                Client.DownloadFile(Easy_URL & Now_HTML.Substring(0, Kosuu) & ".jpg", my_Path & "\tempW\EasyPal.jpg")
+                                Client.DownloadFile(Easy_URL & Now_HTML.Substring(0, Slash_Pos) & ".jpg", my_Path & "\tempW\EasyPal.jpg")
                                 Client.Dispose()
                             Catch ex As Exception
-                                dx1 = ex.Message
+                                Download_Error = ex.Message
                                 Err.Clear()
                                 Form1.TextBox10.Text = "No Picture in your server"
                             End Try
 
-                            If dx1 = "" Then
+                            If Download_Error = "" Then
                                 Load_Pic()
                                 PictureBox2.Dock = DockStyle.Fill
                                 PictureBox2.Visible = True
@@ -414,18 +414,18 @@ WWW:
         Fs.Close()
 
     End Sub
-    Private Sub Size_Change(mm As String)
+    Private Sub Size_Change(File_Name As String)
         HTML_Status = 0
         Disp_Width = 0
         Disp_Height = 0
-        If IO.File.Exists(mm) Then
+        If IO.File.Exists(File_Name) Then
             If IO.File.Exists(my_Path & "\tempW\tempX.html") Then
                 Kill(my_Path & "\tempW\tempX.html")
             End If
             Dim Writer As New System.IO.StreamWriter(my_Path & "\tempW\tempX.html", False, System.Text.Encoding.Default)
             Dim Reader As System.IO.StreamReader
             Dim Line As String
-            Reader = New System.IO.StreamReader(mm, System.Text.Encoding.Default)
+            Reader = New System.IO.StreamReader(File_Name, System.Text.Encoding.Default)
             Do
                 Line = Reader.ReadLine()
                 If Line Is Nothing Then Exit Do
@@ -467,24 +467,24 @@ WWW:
         End If
     End Sub
 
-    Private Sub Size_Change2(mm As String)
-        Dim dx As Object
+    Private Sub Size_Change2(URL_Name As String)
+        Dim Download_Error As Object
         Dim Reader As System.IO.StreamReader
         Dim Line As String
 
         Dim Client As New WebClient
-        dx = ""
+        Download_Error = ""
         Try
             Client.Dispose()
-            Client.DownloadFile(mm, my_Path & "\tempW\tempN.html")
+            Client.DownloadFile(URL_Name, my_Path & "\tempW\tempN.html")
             Client.Dispose()
         Catch ex As Exception
-            dx = ex.Message
+            Download_Error = ex.Message
             Err.Clear()
             Form1.TextBox10.Text = "No HTML in your server"
         End Try
 
-        If dx = "" Then
+        If Download_Error = "" Then
             HTML_Status = 0
             Disp_Width = 0
             Disp_Height = 0
@@ -539,9 +539,9 @@ WWW:
     End Sub
 
 
-    Private Sub Picture_Read(aa As String)
+    Private Sub Picture_Read(File_Name As String)
         Dim Fs As System.IO.FileStream
-        Fs = New System.IO.FileStream(aa, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+        Fs = New System.IO.FileStream(File_Name, System.IO.FileMode.Open, System.IO.FileAccess.Read)
         Dim loaded As Image = Image.FromStream(Fs)
         PictureBox1.Image = New Bitmap(loaded)
         loaded.Dispose()
